@@ -190,6 +190,7 @@ Public Class ApiUsage
             End If
 
             Update(m_objmfScanFront.Image, m_objmfScanBack.Image, strMicr)
+            DocBackStep7(transactionNumber)
 
         End If
 
@@ -206,6 +207,13 @@ Public Class ApiUsage
 
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' 001 adds its Step7 work on each document here, after the MICR text and images are
+    ''' queued to MainForm; in 002 the call compiles away.
+    ''' </summary>
+    Partial Private Sub DocBackStep7(ByVal transactionNumber As Integer)
     End Sub
 
     Private Sub Update(ByVal FrontImage As Image, ByVal BackImage As Image, ByVal strMicr As String)
