@@ -1,7 +1,7 @@
-Imports System.Text.RegularExpressions
 Imports TM_S1000Sample
 Imports Xunit
 
+' The Step2 jobs; 001 links this file and runs them on its Step7 window too.
 Public Class MainFormTests
 
     Public Const Doc1 As String = "MICR=T1T 11U 01|OCR=01 1"
@@ -11,11 +11,12 @@ Public Class MainFormTests
     <Fact>
     Public Sub ScanShowsEachDocumentAndTheCountInTheTitle()
         Using f As MainForm = Ui.Open(Function() New MainForm, Doc1, Doc2)
+            Dim title As String = f.Text
             Dim shown As New List(Of String)
             AddHandler Ui.Find(f, "TextBoxMicr").TextChanged, Sub(s, e) shown.Add(CType(s, Control).Text)
             Ui.Scan(f)
             Assert.Equal({"T1T 11U 01", "T2T 22U 02"}, shown)
-            Assert.Matches("^TM-S1000SampleStep2 - Scan Complete\(2 @ [0-9.]+ DPM \)$", f.Text)
+            Assert.Matches("^" & title & " - Scan Complete\(2 @ [0-9.]+ DPM \)$", f.Text)
             Assert.NotNull(CType(Ui.Find(f, "PictureBoxFront"), PictureBox).Image)
             Assert.NotNull(CType(Ui.Find(f, "PictureBoxBack"), PictureBox).Image)
             Assert.True(Ui.Find(f, "btnScan").Enabled)
@@ -33,11 +34,12 @@ Public Class MainFormTests
     <Fact>
     Public Sub CancelEndsTheScanAfterTheCurrentDocument()
         Using f As MainForm = Ui.Open(Function() New MainForm, Doc1, Doc2, Doc1)
+            Dim title As String = f.Text
             Ui.Click(f, "btnScan")
             Ui.Until(Function() Ui.Find(f, "TextBoxMicr").Text <> "")
             Ui.Click(f, "btnCancel")
             Ui.Until(Function() f.Text.Contains("Complete"))
-            Assert.StartsWith("TM-S1000SampleStep2 - Scan Complete(1 @", f.Text)
+            Assert.StartsWith(title & " - Scan Complete(1 @", f.Text)
         End Using
     End Sub
 

@@ -3,11 +3,12 @@ Imports System.Linq
 Imports TM_S1000Sample
 Imports Xunit
 
-Public Class MainFormTests
+' The Step7 jobs; 002's MainFormTests, linked in, run the Step2 jobs on this window.
+Public Class Step7Tests
 
-    Const Doc1 As String = "MICR=T1T 11U 01|OCR=01 1"
-    Const Doc2 As String = "MICR=T2T 22U 02|OCR=02 2"
-    Const Unreadable As String = "MICR=T3T 3?U 03|OCR=03 3"
+    Const Doc1 As String = MainFormTests.Doc1
+    Const Doc2 As String = MainFormTests.Doc2
+    Const Unreadable As String = MainFormTests.Unreadable
 
     ''' <summary>Answers the Configure dialog with the endorsement and Confirmation, by the button named.</summary>
     Private Shared Sub Configure(ByVal f As MainForm, ByVal endorsement As String, ByVal confirmation As Boolean, ByVal button As String)
@@ -24,15 +25,11 @@ Public Class MainFormTests
     End Function
 
     <Fact>
-    Public Sub ScanShowsMicrOcrAndImagesAndEnablesTheButtonsAgain()
+    Public Sub ScanShowsTheOcrLineAndEnablesConfigureAndCleaningAgain()
         Using f As MainForm = Ui.Open(Function() New MainForm, Doc1, Doc2)
             Ui.Scan(f)
-            Assert.Matches("^TM-S1000SampleStep7 - Scan Complete\(2 @ [0-9.]+ DPM \)$", f.Text)
-            Assert.Equal("T2T 22U 02", Ui.Find(f, "TextBoxMicr").Text)
             Assert.Equal("02 2", Ui.Find(f, "TextBoxOcr").Text)
-            Assert.NotNull(CType(Ui.Find(f, "PictureBoxFront"), PictureBox).Image)
-            Assert.NotNull(CType(Ui.Find(f, "PictureBoxBack"), PictureBox).Image)
-            Assert.True(Ui.Find(f, "btnScan").Enabled AndAlso Ui.Find(f, "btnConfigure").Enabled AndAlso Ui.Find(f, "btnCleaning").Enabled)
+            Assert.True(Ui.Find(f, "btnConfigure").Enabled AndAlso Ui.Find(f, "btnCleaning").Enabled)
         End Using
     End Sub
 
@@ -98,24 +95,6 @@ Public Class MainFormTests
             Ui.Click(f, "btnCleaning")
             Assert.Equal({"ErrNoPaper"}, Ui.Dialogs)
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub CancelEndsTheScanAfterTheCurrentDocument()
-        Using f As MainForm = Ui.Open(Function() New MainForm, Doc1, Doc2, Doc1)
-            Ui.Click(f, "btnScan")
-            Ui.Until(Function() Ui.Find(f, "TextBoxMicr").Text <> "")
-            Ui.Click(f, "btnCancel")
-            Ui.Until(Function() f.Text.Contains("Complete"))
-            Assert.StartsWith("TM-S1000SampleStep7 - Scan Complete(1 @", f.Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ExitClosesTheWindow()
-        Dim f As MainForm = Ui.Open(Function() New MainForm, Doc1)
-        Ui.Click(f, "btnExit")
-        Assert.True(f.IsDisposed)
     End Sub
 
 End Class
