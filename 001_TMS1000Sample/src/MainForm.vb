@@ -130,6 +130,7 @@ Public Class MainForm
 
 		' Get the users's configuration and pass it to the API
 		m_objConfig = m_objConfirmF.Proc
+		m_objConfirmF.Dispose()
 		m_objApi.SetProc(m_objConfig)
 
 		' A non-zero "Confirmation OK" entry means the operator accepted.
@@ -157,6 +158,7 @@ Public Class MainForm
 
 		' Get the form configuration
 		m_objConfig = configureF.Proc
+		configureF.Dispose()
 
 		' Set the API configuration
 		m_objApi.Configure(m_objConfig)

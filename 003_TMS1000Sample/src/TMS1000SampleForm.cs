@@ -342,6 +342,7 @@ namespace TMS1000Sample
 			objConfigureForm.SetProc(m_objConfig);
 			objConfigureForm.ShowDialog();
 			m_objConfig = objConfigureForm.GetProc();
+			objConfigureForm.Dispose();
 
 			m_objApi.Configure(m_objConfig);
 		}
@@ -357,6 +358,7 @@ namespace TMS1000Sample
 			objConfirmationForm.SetProc(m_objConfig, m_objApi.GetErrorOccured());
 			objConfirmationForm.ShowDialog();
 			m_objConfig = objConfirmationForm.GetProc();
+			objConfirmationForm.Dispose();
 
 			m_objApi.SetProc(m_objConfig);
 

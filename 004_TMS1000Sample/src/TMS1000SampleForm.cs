@@ -483,6 +483,7 @@ namespace TMS1000Sample
 			// The possibly changed settings are read back after the modal dialog closes and pushed
 			// to the API so the next scan uses them.
 			m_objConfig = clsChild.GetProc();
+			clsChild.Dispose();
 			//Configure setting
 			m_objApi.Configure(m_objConfig);
 		}
@@ -499,6 +500,7 @@ namespace TMS1000Sample
 			clsChild.SetProc(m_objConfig, m_objApi.GetErrorOccured());
 			clsChild.ShowDialog();
 			m_objConfig = clsChild.GetProc();
+			clsChild.Dispose();
 			m_objApi.SetProc(m_objConfig);
 			return m_objConfig.GetValueBool("Confirmation OK");
 		}
