@@ -103,7 +103,7 @@ Public Class MainForm
 			tmSpan = tmSpan.Subtract(m_objApi.GetStartWaitTime())
 			' Documents per minute over the adjusted span, e.g. 3 documents in 0.5 minutes
 			' gives 6 DPM.
-			dpmThroughput = (Convert.ToDouble(numScanned) / tmSpan.TotalMinutes)
+			dpmThroughput = (numScanned / tmSpan.TotalMinutes)
 
 			' G4 keeps four significant digits, so 12.3456 shows as 12.35.
 			Text = "TM-S1000SampleStep7 - Scan Complete(" + numScanned.ToString() + " @ " + dpmThroughput.ToString("G4") + " DPM )"

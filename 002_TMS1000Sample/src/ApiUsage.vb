@@ -258,10 +258,10 @@ Public Class ApiUsage
         Dim timeReadWait As UInt32 = m_objmfProcess.StartWaitTime    ' Start the read wait time (unit: ms)
         ' StartWaitTime is in milliseconds and is capped at 6400. For example, 10000 becomes
         ' 6.4 s.
-        If timeReadWait > Convert.ToUInt32(6400) Then                ' Limit the reading wait time to 6 seconds and 400 milliseconds.
-            timeReadWait = Convert.ToUInt32(6400)
+        If timeReadWait > 6400 Then                ' Limit the reading wait time to 6 seconds and 400 milliseconds.
+            timeReadWait = 6400
         End If
-        Return TimeSpan.FromMilliseconds(Convert.ToDouble(timeReadWait))
+        Return TimeSpan.FromMilliseconds(timeReadWait)
     End Function
 
 End Class

@@ -285,7 +285,7 @@ namespace TMS1000Sample
 				//calc scan num
 				long lTotalScanNum = transactionNumber - m_iStartTransactionNumber + 1;
 				//calc dpm
-				double dDPM = (double)lTotalScanNum / objProcessTime.TotalMinutes;
+				double dDPM = lTotalScanNum / objProcessTime.TotalMinutes;
 				//window title
 				this.Text = "TM-S1000SampleStep7 Scan Complete(" + lTotalScanNum.ToString() + " @ " + dDPM.ToString("G4") + " DPM )";
 
