@@ -96,8 +96,7 @@ Public Class MainForm
 			' Count is inclusive of both ends: if the transaction number was 10 before the
 			' scan and the last one is 12, three documents were scanned.
 			Dim numScanned As Integer = (lastTransactionNumber - m_iTransactionNumber + 1)
-			Dim tmTotalScanTime As DateTime = DateTime.Now
-			tmSpan = tmTotalScanTime.Subtract(m_dataScanStartTime)
+			tmSpan = DateTime.Now.Subtract(m_dataScanStartTime)
 
 			' Subtract out the users confirmation wait time
 			tmSpan = tmSpan.Subtract(m_objApi.GetStartWaitTime())
