@@ -120,16 +120,16 @@ Public Class MainForm
 	Public Function Confirmation() As Boolean
 
 		' Create the confirmation form and set the some default data
-		Dim m_objConfirmF As New ConfirmationForm
-		m_objConfirmF.Proc = m_objConfig
-		m_objConfirmF.SetError(m_objApi.GetErrorOccured())
+		Dim confirmF As New ConfirmationForm
+		confirmF.Proc = m_objConfig
+		confirmF.SetError(m_objApi.GetErrorOccured())
 
 		' Show the confirmation form wait for the result
-		m_objConfirmF.ShowDialog()
+		confirmF.ShowDialog()
 
 		' Get the users's configuration and pass it to the API
-		m_objConfig = m_objConfirmF.Proc
-		m_objConfirmF.Dispose()
+		m_objConfig = confirmF.Proc
+		confirmF.Dispose()
 		m_objApi.SetProc(m_objConfig)
 
 		' A non-zero "Confirmation OK" entry means the operator accepted.

@@ -477,13 +477,13 @@ namespace TMS1000Sample
 		/// <param name="e"></param>
 		private void buttonConfigure_Click(object sender, System.EventArgs e)
 		{
-			ConfigureForm clsChild = new ConfigureForm();
-			clsChild.SetProc(m_objConfig);
-			clsChild.ShowDialog();
+			ConfigureForm objConfigureForm = new ConfigureForm();
+			objConfigureForm.SetProc(m_objConfig);
+			objConfigureForm.ShowDialog();
 			// The possibly changed settings are read back after the modal dialog closes and pushed
 			// to the API so the next scan uses them.
-			m_objConfig = clsChild.GetProc();
-			clsChild.Dispose();
+			m_objConfig = objConfigureForm.GetProc();
+			objConfigureForm.Dispose();
 			//Configure setting
 			m_objApi.Configure(m_objConfig);
 		}
@@ -494,13 +494,13 @@ namespace TMS1000Sample
 		/// <returns>true：OK（全処理続行 false：NO（処理停止</returns>
 		public bool Confirmation()
 		{
-			ConfirmationForm clsChild = new ConfirmationForm();
+			ConfirmationForm objConfirmationForm = new ConfirmationForm();
 			// Returns the "Confirmation OK" value the dialog stored; false tells the caller to
 			// stop processing after the buzzer warning.
-			clsChild.SetProc(m_objConfig, m_objApi.GetErrorOccured());
-			clsChild.ShowDialog();
-			m_objConfig = clsChild.GetProc();
-			clsChild.Dispose();
+			objConfirmationForm.SetProc(m_objConfig, m_objApi.GetErrorOccured());
+			objConfirmationForm.ShowDialog();
+			m_objConfig = objConfirmationForm.GetProc();
+			objConfirmationForm.Dispose();
 			m_objApi.SetProc(m_objConfig);
 			return m_objConfig.GetValueBool("Confirmation OK");
 		}
